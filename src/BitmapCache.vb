@@ -14,7 +14,7 @@ Public Class BitmapCache
             ' The same Bitmap is shared by all callers, so changing it affects every user.
             Return mList.Item(key)
         Else
-            GetBitmap = CType(System.Drawing.Image.FromFile(CovertAction.exePath & "Graphic\" & folder & name & ".bmp"), Bitmap)
+            GetBitmap = CType(System.Drawing.Image.FromFile(CovertAction.LocalPath(CovertAction.exePath & "Graphic\" & folder & name & ".bmp")), Bitmap)
             ' The top-left pixel is taken as the background colour.
             If transparent Then GetBitmap.MakeTransparent(GetBitmap.GetPixel(0, 0))
             If facing = Car.Direction.dirWest Then

@@ -37,13 +37,13 @@ Public Class Car
         mStreetY = streetY
         mDir = dir
         mDistance = dist
-        mImage = Image.FromFile(CovertAction.exePath & "Graphic\" & mCarInfo.mColor & "Car.jpg")
-        mImageRight = Image.FromFile(CovertAction.exePath & "Graphic\" & mCarInfo.mColor & "CarFlashRight.jpg")
+        mImage = Image.FromFile(CovertAction.LocalPath(CovertAction.exePath & "Graphic\" & mCarInfo.mColor & "Car.jpg"))
+        mImageRight = Image.FromFile(CovertAction.LocalPath(CovertAction.exePath & "Graphic\" & mCarInfo.mColor & "CarFlashRight.jpg"))
         ' The left-flash image is the right-flash image mirrored, so it is cloned and flipped
         ' before any Turn; all four images then share one orientation.
         mImageLeft = mImageRight.Clone
         mImageLeft.RotateFlip(RotateFlipType.RotateNoneFlipX)
-        mImageFocus = Image.FromFile(CovertAction.exePath & "Graphic\" & mCarInfo.mColor & "CarFocus.jpg")
+        mImageFocus = Image.FromFile(CovertAction.LocalPath(CovertAction.exePath & "Graphic\" & mCarInfo.mColor & "CarFocus.jpg"))
         ' Image files face south, so other directions are rotated from that start.
         If mDir = Car.Direction.dirNorth Then
             Turn(RotateFlipType.Rotate180FlipNone)

@@ -96,7 +96,7 @@ Public Class CarInfo
         Conspiciousity.Text = "Conspiciousity: " & mConsText
         Me.Detection.Value = 0
         ' Needs one file per colour and conspicuousness text, six colours by four levels.
-        Me.BackgroundImage = Image.FromFile(CovertAction.exePath & "Graphic\" & mColor & "Car_" & mConsText & ".jpg")
+        Me.BackgroundImage = Image.FromFile(CovertAction.LocalPath(CovertAction.exePath & "Graphic\" & mColor & "Car_" & mConsText & ".jpg"))
         ' Alpha 50 of 255 keeps label text readable over the background image.
         Speed.BackColor = Color.FromArgb(50, Color.Black)
         Handling.BackColor = Speed.BackColor

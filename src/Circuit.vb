@@ -157,12 +157,46 @@ Public Class Circuit
 
     End Sub
 
+    Sub DrawLeftSideGround(ByVal g As Graphics, ByVal p As Pen)
+        For j As Integer = 0 To 9
+            Dim y As Integer = 42 + 64 * (j \ 2) + 16 * (j Mod 2)
+            If Not mWirePower(0, j) Then g.DrawLine(p, 0, y, 80, y)
+        Next
+    End Sub
+
+    Sub DrawLeftSidePower(ByVal g As Graphics, ByVal p As Pen)
+        For j As Integer = 0 To 9
+            Dim y As Integer = 42 + 64 * (j \ 2) + 16 * (j Mod 2)
+            If mWirePower(0, j) Then g.DrawLine(p, 0, y, 80, y)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Close wires go to the other row of the same chip, far wires to the nearest row of the next
+    ''' chip.
+    ''' </summary>
+    Sub DrawWireDownClose(ByVal g As Graphics, ByVal p As Pen, ByVal x As Integer, ByVal y As Integer)
+        g.DrawLine(p, x, y, x + 32, y + 16)
+    End Sub
+
+    Sub DrawWireDownFar(ByVal g As Graphics, ByVal p As Pen, ByVal x As Integer, ByVal y As Integer)
+        g.DrawLine(p, x, y, x + 32, y + 48)
+    End Sub
+
+    Sub DrawWireUpClose(ByVal g As Graphics, ByVal p As Pen, ByVal x As Integer, ByVal y As Integer)
+        g.DrawLine(p, x, y, x + 32, y - 16)
+    End Sub
+
+    Sub DrawWireUpFar(ByVal g As Graphics, ByVal p As Pen, ByVal x As Integer, ByVal y As Integer)
+        g.DrawLine(p, x, y, x + 32, y - 48)
+    End Sub
+
     ''' <summary>
     ''' Loads the image from disk on every call. Fixed chips get a grey frame; the others get three
     ''' pin marks down each side.
     ''' </summary>
     Sub DrawChip(ByRef g As Graphics, ByVal fn As String, ByVal x As Integer, ByVal y As Integer, ByVal fixed As Boolean)
-        Dim Bmp As Image = Image.FromFile(CovertAction.exePath & "Graphic\" & fn & ".jpg")
+        Dim Bmp As Image = Image.FromFile(CovertAction.LocalPath(CovertAction.exePath & "Graphic\" & fn & ".jpg"))
         g.DrawImage(Bmp, x, y)
         Dim rect As Rectangle
         If fixed Then

@@ -2,7 +2,7 @@ Imports System.Runtime.InteropServices
 
 Public Class CityView
 
-    <DllImport("GDI32.DLL", CharSet:=CharSet.Auto, SetLastError:=True)> _
+    <DllImport("gdi32.dll", CharSet:=CharSet.Auto, SetLastError:=True)> _
     Public Shared Function BitBlt(ByVal hdcDest As IntPtr, ByVal nXDest As Integer, ByVal nYDest As Integer, ByVal nWidth As Integer, ByVal nHeight As Integer, ByVal hdcSrc As IntPtr, ByVal nXSrc As Integer, ByVal nYSrc As Integer, ByVal dwRop As Integer) As Boolean
     End Function
 
@@ -72,10 +72,10 @@ Public Class CityView
         ' szAllFiles.Count. This still works when the folder holds no .jpg files.
         ReDim mBuildingImage(szAllFiles.Count)
         For idx = 0 To szAllFiles.Count - 1
-            mBuildingImage(idx) = Image.FromFile(szAllFiles(idx))
+            mBuildingImage(idx) = Image.FromFile(CovertAction.LocalPath(szAllFiles(idx)))
         Next
 
-        mBuildingImage(szAllFiles.Count) = Image.FromFile(CovertAction.exePath & "Graphic\Airport.jpg")
+        mBuildingImage(szAllFiles.Count) = Image.FromFile(CovertAction.LocalPath(CovertAction.exePath & "Graphic\Airport.jpg"))
 
         For i = 0 To 25
             For j = 0 To 25
@@ -491,7 +491,7 @@ Public Class CityView
     Public Sub UpdateCarShadow()
         ' The image is reloaded on every call because RotateFlip changes it in place. Rotating a
         ' cached copy would compound the rotations. South needs no rotation.
-        mCarShadowImage = Image.FromFile(CovertAction.exePath & "Graphic\CarShadow.jpg")
+        mCarShadowImage = Image.FromFile(CovertAction.LocalPath(CovertAction.exePath & "Graphic\CarShadow.jpg"))
         If (mSuspectCar.mDir = Car.Direction.dirNorth) Then
             mCarShadowImage.RotateFlip(RotateFlipType.Rotate180FlipNone)
         ElseIf (mSuspectCar.mDir = Car.Direction.dirEast) Then

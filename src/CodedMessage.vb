@@ -12,6 +12,70 @@ Public Class CodedMessage
     Private mShownTime As Date
     Private mCovertAction As CovertAction
 
+    Public Sub New(ByVal message As String, ByVal ca As CovertAction)
+
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        ' Add any initialization after the InitializeComponent() call.
+        mMsg = message
+        mCovertAction = ca
+
+        ' Shuffle the plain letters; a plain letter is coded as the letter at its index in mCode.
+        mCode = "ABCDEFGHIJKLMNOPQRSTUVWXYZ".ToCharArray()
+        For i As Integer = 25 To 1 Step -1
+            Dim k As Integer = gRand.Next(i + 1)
+            Dim c As Char = mCode(i)
+            mCode(i) = mCode(k)
+            mCode(k) = c
+        Next
+
+        ReDim mLFList(25)
+        For i As Integer = 0 To 25
+            mLFList(i) = New LetterFrequency
+            mLFList(i).CodedLetter.Text = ChrW(AscW("A"c) + i)
+            mLFList(i).Guess.Text = " "
+            mLFList(i).Frequency.Text = "0"
+        Next
+
+        ' The message is laid out word by word, wrapping before a word that would pass the right
+        ' edge.
+        mMsgLetters = New Collection
+        Dim x As Integer = 8
+        Dim y As Integer = 40
+        For Each word As String In mMsg.ToUpper().Split(" "c)
+            If x + word.Length * 14 > ClientSize.Width - 8 Then
+                x = 8
+                y += 30
+            End If
+            For Each ch As Char In word & " "
+                Dim ml As New MessageLetter
+                If ch >= "A"c And ch <= "Z"c Then
+                    Dim lf As LetterFrequency = mLFList(Array.IndexOf(mCode, ch))
+                    lf.Frequency.Text = CInt(lf.Frequency.Text) + 1
+                    ml.CodedLetter.Text = lf.CodedLetter.Text
+                Else
+                    ml.CodedLetter.Text = ch
+                End If
+                ml.Guess.Text = " "
+                ml.Location = New Point(x, y)
+                Controls.Add(ml)
+                mMsgLetters.Add(ml)
+                x += 14
+            Next
+        Next
+
+        ' The 26 letter counts sit below the message, seven to a row.
+        For i As Integer = 0 To 25
+            mLFList(i).Location = New Point(8 + (i Mod 7) * 82, y + 50 + (i \ 7) * 22)
+            Controls.Add(mLFList(i))
+        Next
+
+        mShownTime = Now
+        Time.Text = mShownTime
+        TimeTimer.Enabled = True
+    End Sub
+
     Private Sub CodedMessage_KeyPress( _
             ByVal sender As Object, _
             ByVal e As System.Windows.Forms.KeyPressEventArgs) _

@@ -8,6 +8,14 @@ Public Class CovertAction
 
     ' Define a global random number generator
     Public Shared gRand As New Random
+
+    ''' <summary>
+    ''' Paths are written with backslashes; this gives the same path with the separator of the
+    ''' system the program runs on.
+    ''' </summary>
+    Public Shared Function LocalPath(ByVal path As String) As String
+        Return path.Replace("\"c, System.IO.Path.DirectorySeparatorChar)
+    End Function
     Sub New()
 
         ' This call is required by the Windows Form Designer.
@@ -142,7 +150,15 @@ Public Class CovertAction
     End Sub
 
     Public Sub PlayMusic()
+        Dim fn As String = RandomFile(mMusicFolder, "*.wav")
+        If fn = "" Then Exit Sub
 
+        ' A PCM WAV file holds its bytes per second at offset 28 and its samples after a 44-byte
+        ' header, which gives the song's length.
+        Dim song() As Byte = My.Computer.FileSystem.ReadAllBytes(fn)
+        NextSongTimer.Interval = Math.Max(1, CInt((song.Length - 44) * 1000L / BitConverter.ToInt32(song, 28)))
+        NextSongTimer.Enabled = True
+        My.Computer.Audio.Play(fn, AudioPlayMode.Background)
     End Sub
 
     Private Sub NextSongTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles NextSongTimer.Tick

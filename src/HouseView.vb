@@ -21,6 +21,69 @@ Public Class HouseView
 
     Private mRoomBmp As Bitmap
 
+    ''' <summary>
+    ''' Builds a house of 2 to 4 by 2 to 4 offices. Facing doors of neighbouring rooms are joined,
+    ''' and the agent comes in through one of the outside doors.
+    ''' </summary>
+    Public Sub Init(ByVal ca As CovertAction)
+        mCovertAction = ca
+        mFurnBmpCache = New BitmapCache(ca)
+
+        mCtx = BufferedGraphicsManager.Current
+        mCtx.MaximumBuffer = New Size(mSize + 1, mSize + 1)
+        mGraphic = mCtx.Allocate(Me.CreateGraphics, New Rectangle(0, 0, mSize, mSize))
+
+        Dim cols As Integer = 2 + gRand.Next(3)
+        Dim rows As Integer = 2 + gRand.Next(3)
+        For ix As Integer = 0 To cols - 1
+            For iy As Integer = 0 To rows - 1
+                Dim ri As New RoomInfo(ca)
+                ri.mRoomIndex = New Point(ix, iy)
+                ri.SetSizeAndDoors(mFurnBmpCache)
+                ri.SetAsOffice(mFurnBmpCache)
+                mRoomInfo(ix, iy) = ri
+                mRooms.Add(ri)
+                mRoomColSize(ix) = Math.Max(mRoomColSize(ix), ri.mSize.X)
+                mRoomRowSize(iy) = Math.Max(mRoomRowSize(iy), ri.mSize.Y)
+            Next
+        Next
+
+        For Each ri As RoomInfo In mRooms
+            For Each d As Door In ri.mDoors
+                d.mRoomInfo = ri
+                Dim p As Point = ri.mRoomIndex
+                If d.mFacing = Car.Direction.dirSouth Then
+                    p.Y -= 1
+                ElseIf d.mFacing = Car.Direction.dirNorth Then
+                    p.Y += 1
+                ElseIf d.mFacing = Car.Direction.dirEast Then
+                    p.X -= 1
+                Else
+                    p.X += 1
+                End If
+                If p.X >= 0 And p.X < cols And p.Y >= 0 And p.Y < rows Then
+                    For Each od As Door In mRoomInfo(p.X, p.Y).mDoors
+                        If od.mFacing = (d.mFacing + 2) Mod 4 Then d.mOtherSide = od
+                    Next
+                Else
+                    mOutsideDoors.Add(d)
+                End If
+            Next
+        Next
+
+        Dim entry As Door = mOutsideDoors(1 + gRand.Next(mOutsideDoors.Count))
+        mAgent = New Person(entry.GetPos(), entry.mFacing, entry.mRoomInfo)
+        For Each ri As RoomInfo In mRooms
+            If Not ri.Equals(mAgent.mRoomInfo) Then
+                Dim g As New Person(ri.GetRandomPos(), Car.Direction.dirSouth, ri)
+                mGuards.Add(g)
+                SetRandomDestination(g, False, Nothing)
+            End If
+        Next
+
+        PaintOnBitmap()
+    End Sub
+
     Public Function GetCurrentRoom() As RoomInfo
         Return mAgent.mRoomInfo
     End Function

@@ -24,7 +24,7 @@ Public Function OpenFile(ByVal filename As String) As Boolean
     Else
         mCiaBriefing = file.ReadLine()
         line = file.ReadLine()
-        If line.Length = 0 Or line.Chars(0) <> "[" Then
+        If line Is Nothing OrElse line.Length = 0 OrElse line.Chars(0) <> "[" Then
             mErrorMsg = line & _
               ": The first line after the CIA briefing must be '[Roles,...]"
         Else
@@ -43,7 +43,7 @@ Public Function OpenFile(ByVal filename As String) As Boolean
                 line = file.ReadLine()
             Loop While Not (line Is Nothing OrElse line.Length = 0 OrElse _
               line.Chars(0) = "[")
-            If line.Length = 0 Or line.Chars(0) <> "[" Then
+            If line Is Nothing OrElse line.Length = 0 OrElse line.Chars(0) <> "[" Then
                 mErrorMsg = line & _
                   ": The first line after the roles must be '[Event,...]"
             Else

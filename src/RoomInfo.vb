@@ -14,6 +14,53 @@ Partial Public Class RoomInfo
     Public mFurnitures As Collection
     Public mDoors As Collection
 
+    Public Sub New()
+        mFurnitures = New Collection
+        mDoors = New Collection
+        mWallColor = Color.AntiqueWhite
+        mSkirtingColor = Color.White
+        mFloorBrush = New SolidBrush(Color.FromArgb(167, 153, 144))
+        SetSize(10, 10)
+    End Sub
+
+    Public Sub New(ByVal ca As CovertAction)
+        Me.New()
+        mCovertAction = ca
+    End Sub
+
+    ''' <summary>
+    ''' The floor is w by h cells of 40 px inside a 40 px wall band, walked on a grid of 10 px
+    ''' cells.
+    ''' </summary>
+    Public Sub SetSize(ByVal w As Integer, ByVal h As Integer)
+        mSize = New Point(w, h)
+        mFloorRect = New Rectangle(40, 40, w * 40, h * 40)
+        mDistW = w * 4 - 1
+        mDistH = h * 4 - 1
+        ReDim mDistMatrix(mDistW, mDistH)
+    End Sub
+
+    ''' <summary>
+    ''' An open door shows the floor through its doorway.
+    ''' </summary>
+    Public Sub Paint(ByVal clipRect As Rectangle, ByVal g As Graphics)
+        g.Clear(mWallColor)
+        g.FillRectangle(mFloorBrush, mFloorRect)
+        Dim p As New Pen(mSkirtingColor)
+        p.Width = 4
+        g.DrawRectangle(p, mFloorRect)
+        For Each d As Door In mDoors
+            If d.mCrack Then
+                g.FillRectangle(mFloorBrush, d.GetSpaceTakenRect())
+            Else
+                g.DrawImage(d.mImage, d.mPos)
+            End If
+        Next
+        For Each f As Furniture In mFurnitures
+            g.DrawImage(f.mImage, f.mPos)
+        Next
+    End Sub
+
     Public Sub SetSizeAndDoors(ByVal bmpCache As BitmapCache)
 
         ' Next(4) returns 0 to 3, so each side of the room is 6 to 9 cells.

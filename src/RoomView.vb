@@ -30,6 +30,19 @@ Public Class RoomView
 
         AddHandler Me.MouseMove, AddressOf RoomView_MouseMove
     End Sub
+    Public Sub Init(ByVal ca As CovertAction, ByVal house As HouseView)
+        mCovertAction = ca
+        mHouse = house
+        mGuardBmpCache = New BitmapCache(ca)
+        mWalkCursor = New Cursor(CovertAction.exePath & "Graphic\CombatWalk.cur")
+        mStandCrouchCursor = New Cursor(CovertAction.exePath & "Graphic\CombatStandCrouch.cur")
+        For i As Integer = 0 To 5
+            mAimCursor(i) = New Cursor(CovertAction.exePath & "Graphic\CombatAim" & i & ".cur")
+        Next
+        Me.Cursor = mWalkCursor
+        mOrigPos = Location
+        SetCurrentRoom()
+    End Sub
     Public Sub SetCurrentRoom()
         Dim ri As RoomInfo = mHouse.GetCurrentRoom
         ' Room size in cells plus two extra cells, at 40 pixels per cell, centered in the 480 by
