@@ -172,19 +172,19 @@ Public Class CityView
             ' mStreetS of (x, y) is the segment between rows y - 1 and y. Going north uses the
             ' cell's own flag and going south uses the flag of the cell below. CanCarGo follows
             ' the same rule, so both must change together.
-            If (p1.Y > 0 AndAlso mBuildingMatrix(p1.X, p1.Y).mStreetS And mDestDist(p1.X, p1.Y - 1) < 0) Then
+            If (p1.Y > 0 AndAlso mBuildingMatrix(p1.X, p1.Y).mStreetS AndAlso mDestDist(p1.X, p1.Y - 1) < 0) Then
                 ns.Add(New Point(p1.X, p1.Y - 1))
                 mDestDist(p1.X, p1.Y - 1) = d
             End If
-            If (p1.X > 0 AndAlso mBuildingMatrix(p1.X, p1.Y).mStreetE And mDestDist(p1.X - 1, p1.Y) < 0) Then
+            If (p1.X > 0 AndAlso mBuildingMatrix(p1.X, p1.Y).mStreetE AndAlso mDestDist(p1.X - 1, p1.Y) < 0) Then
                 ns.Add(New Point(p1.X - 1, p1.Y))
                 mDestDist(p1.X - 1, p1.Y) = d
             End If
-            If (p1.Y < 25 AndAlso mBuildingMatrix(p1.X, p1.Y + 1).mStreetS And mDestDist(p1.X, p1.Y + 1) < 0) Then
+            If (p1.Y < 25 AndAlso mBuildingMatrix(p1.X, p1.Y + 1).mStreetS AndAlso mDestDist(p1.X, p1.Y + 1) < 0) Then
                 ns.Add(New Point(p1.X, p1.Y + 1))
                 mDestDist(p1.X, p1.Y + 1) = d
             End If
-            If (p1.X < 25 AndAlso mBuildingMatrix(p1.X + 1, p1.Y).mStreetE And mDestDist(p1.X + 1, p1.Y) < 0) Then
+            If (p1.X < 25 AndAlso mBuildingMatrix(p1.X + 1, p1.Y).mStreetE AndAlso mDestDist(p1.X + 1, p1.Y) < 0) Then
                 ns.Add(New Point(p1.X + 1, p1.Y))
                 mDestDist(p1.X + 1, p1.Y) = d
             End If
