@@ -1,0 +1,88 @@
+Imports System.IO
+
+Public Class CryptoTests
+    Private Shared Function OpenCodedMessage(ByVal ca As CovertAction) As CodedMessage
+        ca.Show()
+        CallMember(ca, "CryptoToolStripMenuItem_Click", ca, EventArgs.Empty)
+        Return CType(Assert.Single(ca.MdiChildren), CodedMessage)
+    End Function
+
+    Private Shared Sub Press(ByVal cm As CodedMessage, ByVal key As Char)
+        CallMember(cm, "CodedMessage_KeyPress", cm, New KeyPressEventArgs(key))
+    End Sub
+
+    <Fact>
+    Public Sub RightGuessForEveryCodedLetterIsDone()
+        Dim ca As CovertAction = NewMainWindow()
+        Dim cm As CodedMessage = OpenCodedMessage(ca)
+        Dim code() As Char = CType(GetField(cm, "mCode"), Char())
+        Dim letters As Collection = CType(GetField(cm, "mMsgLetters"), Collection)
+        Dim pressed As String = ""
+        For Each ml As MessageLetter In letters
+            Dim coded As Char = ml.CodedLetter.Text.Chars(0)
+            If Char.IsLetter(coded) And Not pressed.Contains(coded) Then
+                pressed &= coded
+                Press(cm, Char.ToLower(coded))
+                Press(cm, code(AscW(coded) - AscW("A"c)))
+            End If
+        Next
+        Assert.Equal("Done!", cm.GuessPct.Text)
+        Assert.False(cm.TimeTimer.Enabled)
+        ca.Close()
+    End Sub
+
+    <Fact>
+    Public Sub WrongGuessLeavesTheMessageUnfinished()
+        Dim ca As CovertAction = NewMainWindow()
+        Dim cm As CodedMessage = OpenCodedMessage(ca)
+        Dim code() As Char = CType(GetField(cm, "mCode"), Char())
+        Dim letters As Collection = CType(GetField(cm, "mMsgLetters"), Collection)
+        Dim first As Char = CType(letters(1), MessageLetter).CodedLetter.Text.Chars(0)
+        For Each ml As MessageLetter In letters
+            Dim coded As Char = ml.CodedLetter.Text.Chars(0)
+            If Char.IsLetter(coded) Then
+                Dim plain As Char = code(AscW(coded) - AscW("A"c))
+                ' The first coded letter always gets a wrong plain letter.
+                If coded = first Then plain = ChrW(AscW("A"c) + (AscW(plain) - AscW("A"c) + 1) Mod 26)
+                Press(cm, coded)
+                Press(cm, plain)
+            End If
+        Next
+        Assert.StartsWith("Guess: ", cm.GuessPct.Text)
+        Assert.True(cm.TimeTimer.Enabled)
+        ca.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ShippedPlotReads()
+        Dim p As New Plot
+        Assert.True(p.OpenFile(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Plot", "Smuggling.txt")), p.mErrorMsg)
+        Assert.Equal(4, p.mCrimeRoles.Count)
+        Assert.Equal(5, p.mEvents.Count)
+    End Sub
+
+    ''' <summary>
+    ''' Each case is a plot with one fault, its lines separated by "|".
+    ''' </summary>
+    <Theory>
+    <InlineData("[CIA Briefing]|b|[Roles]|Boss,enemy,new,mastermind|[Events]|E,message,Boss,Boss|t|", "relation must be")>
+    <InlineData("[CIA Briefing]|b|[Roles]|Boss,main,new,chief|[Events]|E,message,Boss,Boss|t|", "rank must be")>
+    <InlineData("[CIA Briefing]|b|[Roles]|Boss,main,Other,agent|[Events]|E,message,Boss,Boss|t|", "city must be")>
+    <InlineData("[CIA Briefing]|b|[Roles]|Boss,main,new,agent|[Events]|E,message,Spy,Boss|t|", "sender must be")>
+    <InlineData("[CIA Briefing]|b|[Roles]|Boss,main,new,agent|[Events]|E,message,Boss,Spy|t|", "receiver must be")>
+    <InlineData("[CIA Briefing]|b|[Roles]|Boss,main,new,agent|[Events]|E,news,Boss,Boss|t|", "news must be 'NONE'")>
+    <InlineData("[CIA Briefing]|b|[Roles]|Boss,main,new,agent|[Events]|E,message,Boss,Boss,F|t|", "dependencies must contain")>
+    <InlineData("[CIA Briefing]|b|[Roles]|Boss,main,new,agent|[Events]|E,message,Boss,Boss|t|F,message,Boss,Boss|t|", "separated by an empty line")>
+    <InlineData("[CIA Briefing]|b||Boss,main,new,agent", "after the CIA briefing")>
+    <InlineData("[CIA Briefing]|b|[Roles]|Boss,main,new,agent||[Events]", "after the roles")>
+    <InlineData("[CIA Briefing]|b|[Roles]|Boss,main,new,agent", "after the roles")>
+    <InlineData("Briefing|b", "first line must be")>
+    Public Sub BrokenPlotGivesTheParsersMessage(ByVal text As String, ByVal message As String)
+        Dim fn As String = Path.GetTempFileName()
+        File.WriteAllText(fn, text.Replace("|", vbLf))
+        Dim p As New Plot
+        Assert.False(p.OpenFile(fn))
+        Assert.Contains(message, p.mErrorMsg)
+        File.Delete(fn)
+    End Sub
+End Class
