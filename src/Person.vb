@@ -264,10 +264,10 @@ Public Function MoveToward(ByVal dest As Point) As Boolean
         If CanMoveTo(x, y, nearDoor) Then
             mPosX = x
             mPosY = y
-        ElseIf Math.Abs(dy) > 1 And _
+        ElseIf Math.Abs(dy) > 1 AndAlso _
           CanMoveTo(mPosX, mPosY + Math.Abs(dy) / dy, nearDoor) Then
             mPosY += Math.Abs(dy) / dy
-        ElseIf Math.Abs(dx) > 1 And _
+        ElseIf Math.Abs(dx) > 1 AndAlso _
           CanMoveTo(mPosX + Math.Abs(dx) / dx, mPosY, nearDoor) Then
             mPosX += Math.Abs(dx) / dx
         Else
