@@ -24,7 +24,7 @@ Public Class CodedMessage
         ' Shuffle the plain letters; a plain letter is coded as the letter at its index in mCode.
         mCode = "ABCDEFGHIJKLMNOPQRSTUVWXYZ".ToCharArray()
         For i As Integer = 25 To 1 Step -1
-            Dim k As Integer = gRand.Next(i + 1)
+            Dim k As Integer = CovertAction.gRand.Next(i + 1)
             Dim c As Char = mCode(i)
             mCode(i) = mCode(k)
             mCode(k) = c

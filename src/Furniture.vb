@@ -78,9 +78,9 @@ Public Class Furniture
     ''' </summary>
     Public Function SetRandomPos(ByVal offset As Integer, ByVal size As Point, ByVal floorRect As Rectangle, ByVal furnitures As Collection, ByVal doors As Collection) As Boolean
         For i As Integer = 1 To 20
-            SetFacing(CType(gRand.Next(4), Car.Direction))
-            Dim x As Integer = Math.Min(floorRect.Left + gRand.Next(size.X * 4) * 10, floorRect.Right - mImage.Width)
-            Dim y As Integer = Math.Min(floorRect.Top + gRand.Next(size.Y * 4) * 10, floorRect.Bottom - mImage.Height)
+            SetFacing(CType(CovertAction.gRand.Next(4), Car.Direction))
+            Dim x As Integer = Math.Min(floorRect.Left + CovertAction.gRand.Next(size.X * 4) * 10, floorRect.Right - mImage.Width)
+            Dim y As Integer = Math.Min(floorRect.Top + CovertAction.gRand.Next(size.Y * 4) * 10, floorRect.Bottom - mImage.Height)
             If mFacing = Car.Direction.dirSouth Then
                 mPos = New Point(x, floorRect.Top + offset)
             ElseIf mFacing = Car.Direction.dirNorth Then

@@ -33,8 +33,8 @@ Public Class HouseView
         mCtx.MaximumBuffer = New Size(mSize + 1, mSize + 1)
         mGraphic = mCtx.Allocate(Me.CreateGraphics, New Rectangle(0, 0, mSize, mSize))
 
-        Dim cols As Integer = 2 + gRand.Next(3)
-        Dim rows As Integer = 2 + gRand.Next(3)
+        Dim cols As Integer = 2 + CovertAction.gRand.Next(3)
+        Dim rows As Integer = 2 + CovertAction.gRand.Next(3)
         For ix As Integer = 0 To cols - 1
             For iy As Integer = 0 To rows - 1
                 Dim ri As New RoomInfo(ca)
@@ -71,7 +71,7 @@ Public Class HouseView
             Next
         Next
 
-        Dim entry As Door = mOutsideDoors(1 + gRand.Next(mOutsideDoors.Count))
+        Dim entry As Door = mOutsideDoors(1 + CovertAction.gRand.Next(mOutsideDoors.Count))
         mAgent = New Person(entry.GetPos(), entry.mFacing, entry.mRoomInfo)
         For Each ri As RoomInfo In mRooms
             If Not ri.Equals(mAgent.mRoomInfo) Then
