@@ -155,8 +155,10 @@ Public Class CovertAction
 
         ' A PCM WAV file holds its bytes per second at offset 28 and its samples after a 44-byte
         ' header, which gives the song's length.
-        Dim song() As Byte = My.Computer.FileSystem.ReadAllBytes(fn)
-        NextSongTimer.Interval = Math.Max(1, CInt((song.Length - 44) * 1000L / BitConverter.ToInt32(song, 28)))
+        Using song As New System.IO.BinaryReader(System.IO.File.OpenRead(fn))
+            song.BaseStream.Position = 28
+            NextSongTimer.Interval = Math.Max(1, CInt((song.BaseStream.Length - 44) * 1000L / song.ReadInt32()))
+        End Using
         NextSongTimer.Enabled = True
         My.Computer.Audio.Play(fn, AudioPlayMode.Background)
     End Sub
