@@ -67,7 +67,7 @@ Public Class CodedMessage
 
         ' The 26 letter counts sit below the message, seven to a row.
         For i As Integer = 0 To 25
-            mLFList(i).Location = New Point(8 + (i Mod 7) * 82, y + 50 + (i \ 7) * 22)
+            mLFList(i).Location = New Point(8 + (i Mod 7) * mLFList(i).Width, y + 50 + (i \ 7) * 22)
             Controls.Add(mLFList(i))
         Next
 
@@ -75,6 +75,11 @@ Public Class CodedMessage
         Time.Text = mShownTime
         TimeTimer.Enabled = True
     End Sub
+
+    ' Every letter is a key for this window, never a menu mnemonic of the main window.
+    Protected Overrides Function ProcessDialogChar(ByVal charCode As Char) As Boolean
+        Return False
+    End Function
 
     Private Sub CodedMessage_KeyPress( _
             ByVal sender As Object, _

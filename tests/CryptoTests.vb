@@ -53,6 +53,36 @@ Public Class CryptoTests
         ca.Close()
     End Sub
 
+    ''' <summary>
+    ''' Hands each letter, as a character message, to the focused control the way the message loop
+    ''' does: first to be preprocessed, where dialog chars and mnemonics are taken, then to the
+    ''' control itself.
+    ''' </summary>
+    Private Shared Sub TypeKeys(ByVal cm As CodedMessage, ByVal keys As String)
+        Const WM_CHAR As Integer = &H102
+        For Each key As Char In keys
+            Dim m As Message = Message.Create(cm.ActiveControl.Handle, WM_CHAR, New IntPtr(AscW(key)), IntPtr.Zero)
+            If cm.ActiveControl.PreProcessControlMessage(m) <> PreProcessControlState.MessageProcessed Then
+                CallMember(cm.ActiveControl, "WndProc", m)
+            End If
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub MenuMnemonicLettersReachTheCodedMessageAndEveryGuessShows()
+        Dim ca As CovertAction = NewMainWindow()
+        Dim cm As CodedMessage = OpenCodedMessage(ca)
+        Dim lfList() As LetterFrequency = CType(GetField(cm, "mLFList"), LetterFrequency())
+        ' F, H and W are the main menus' mnemonics.
+        TypeKeys(cm, "whfw")
+        Assert.Equal("H", lfList(AscW("W"c) - AscW("A"c)).Guess.Text)
+        Assert.Equal("W", lfList(AscW("F"c) - AscW("A"c)).Guess.Text)
+        For i As Integer = 1 To 25
+            If i Mod 7 <> 0 Then Assert.True(lfList(i).Left >= lfList(i - 1).Right, "letter " & i & " overlaps")
+        Next
+        ca.Close()
+    End Sub
+
     <Fact>
     Public Sub ShippedPlotReads()
         Dim p As New Plot
