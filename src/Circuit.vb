@@ -158,16 +158,21 @@ Public Class Circuit
     End Sub
 
     Sub DrawLeftSideGround(ByVal g As Graphics, ByVal p As Pen)
-        For j As Integer = 0 To 9
-            Dim y As Integer = 42 + 64 * (j \ 2) + 16 * (j Mod 2)
-            If Not mWirePower(0, j) Then g.DrawLine(p, 0, y, 80, y)
-        Next
+        DrawLeftSide(g, p, False)
     End Sub
 
     Sub DrawLeftSidePower(ByVal g As Graphics, ByVal p As Pen)
+        DrawLeftSide(g, p, True)
+    End Sub
+
+    ''' <summary>
+    ''' Draws the input wires on the left that carry power when powered is True, the others when it
+    ''' is False.
+    ''' </summary>
+    Private Sub DrawLeftSide(ByVal g As Graphics, ByVal p As Pen, ByVal powered As Boolean)
         For j As Integer = 0 To 9
             Dim y As Integer = 42 + 64 * (j \ 2) + 16 * (j Mod 2)
-            If mWirePower(0, j) Then g.DrawLine(p, 0, y, 80, y)
+            If mWirePower(0, j) = powered Then g.DrawLine(p, 0, y, 80, y)
         Next
     End Sub
 

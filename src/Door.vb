@@ -22,17 +22,7 @@ Public Class Door
     ''' the door's image.
     ''' </summary>
     Public Overloads Function GetPos() As Point
-        Dim p As New Point(mPos.X + mImage.Width \ 2, mPos.Y + mImage.Height \ 2)
-        If mFacing = Car.Direction.dirSouth Then
-            p.Y = mPos.Y + mImage.Height - 5
-        ElseIf mFacing = Car.Direction.dirNorth Then
-            p.Y = mPos.Y + 5
-        ElseIf mFacing = Car.Direction.dirEast Then
-            p.X = mPos.X + mImage.Width - 5
-        Else
-            p.X = mPos.X + 5
-        End If
-        Return p
+        Return GetFrontPos(-5)
     End Function
 
     Public Overrides Function GetPos(ByVal floorRect As Rectangle) As Point

@@ -53,19 +53,28 @@ Public Class Furniture
     End Function
 
     ''' <summary>
+    ''' The point on the image's centre line, dist px in front of the edge it faces with (a
+    ''' negative dist lies inside the image).
+    ''' </summary>
+    Protected Function GetFrontPos(ByVal dist As Integer) As Point
+        Dim p As New Point(mPos.X + mImage.Width \ 2, mPos.Y + mImage.Height \ 2)
+        If mFacing = Car.Direction.dirSouth Then
+            p.Y = mPos.Y + mImage.Height + dist
+        ElseIf mFacing = Car.Direction.dirNorth Then
+            p.Y = mPos.Y - dist
+        ElseIf mFacing = Car.Direction.dirEast Then
+            p.X = mPos.X + mImage.Width + dist
+        Else
+            p.X = mPos.X - dist
+        End If
+        Return p
+    End Function
+
+    ''' <summary>
     ''' The floor point 15 px in front of the piece, where a person stands to use it.
     ''' </summary>
     Public Overridable Function GetPos(ByVal floorRect As Rectangle) As Point
-        Dim p As New Point(mPos.X + mImage.Width \ 2, mPos.Y + mImage.Height \ 2)
-        If mFacing = Car.Direction.dirSouth Then
-            p.Y = mPos.Y + mImage.Height + 15
-        ElseIf mFacing = Car.Direction.dirNorth Then
-            p.Y = mPos.Y - 15
-        ElseIf mFacing = Car.Direction.dirEast Then
-            p.X = mPos.X + mImage.Width + 15
-        Else
-            p.X = mPos.X - 15
-        End If
+        Dim p As Point = GetFrontPos(15)
         p.X = Math.Max(floorRect.Left + 5, Math.Min(floorRect.Right - 5, p.X))
         p.Y = Math.Max(floorRect.Top + 5, Math.Min(floorRect.Bottom - 5, p.Y))
         Return p
