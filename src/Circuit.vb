@@ -154,6 +154,8 @@ Public Class Circuit
                 g.DrawLine(p, x, y, x + 80, y)
             End If
         Next
+        gr.Dispose()
+        po.Dispose()
 
     End Sub
 
@@ -203,6 +205,7 @@ Public Class Circuit
     Sub DrawChip(ByRef g As Graphics, ByVal fn As String, ByVal x As Integer, ByVal y As Integer, ByVal fixed As Boolean)
         Dim Bmp As Image = Image.FromFile(CovertAction.LocalPath(CovertAction.exePath & "Graphic\" & fn & ".jpg"))
         g.DrawImage(Bmp, x, y)
+        Bmp.Dispose()
         Dim rect As Rectangle
         If fixed Then
             Dim thick As Pen = New Pen(Color.DimGray)
@@ -391,6 +394,7 @@ Public Class Circuit
         mChipInHand.mType = mChipGrid(snapX, snapY).mType
         mChipGrid(snapX, snapY).mType = swap
         mChipGrid(snapX, snapY).mHidden = False
+        Me.Cursor.Dispose()
         Me.Cursor = New Cursor(CovertAction.exePath & "Graphic\Chip" & mChipInHand.mType & ".cur")
 
         ' Only columns to the right of the changed chip can change. Recomputing through column 13

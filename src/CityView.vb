@@ -340,7 +340,7 @@ Public Class CityView
         g.ReleaseHdc(hDC)
         g1.ReleaseHdc(hDC1)
         g1.Dispose()
-        g1.Dispose()
+        b.Dispose()
 
         Return copy
     End Function

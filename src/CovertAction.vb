@@ -211,6 +211,7 @@ Public Class CovertAction
         ' This blocks until car selection closes. The Driving window is then shown however the
         ' dialog was closed.
         c.ShowDialog()
+        c.Dispose()
 
         s.MdiParent = Me
         s.Show()

@@ -15,63 +15,63 @@ Public Function OpenFile(ByVal filename As String) As Boolean
     Dim line As String
     mErrorMsg = ""
 
-    Dim file As System.IO.StreamReader = _
+    Using file As System.IO.StreamReader = _
       New System.IO.StreamReader(filename)
-    line = file.ReadLine()
-    ' Headers are checked only by their first character, '['.
-    If line Is Nothing OrElse line.Length = 0 OrElse line.Chars(0) <> "[" Then
-        mErrorMsg = line & ": The first line must be '[CIA Briefing]'."
-    Else
-        mCiaBriefing = file.ReadLine()
         line = file.ReadLine()
+        ' Headers are checked only by their first character, '['.
         If line Is Nothing OrElse line.Length = 0 OrElse line.Chars(0) <> "[" Then
-            mErrorMsg = line & _
-              ": The first line after the CIA briefing must be '[Roles,...]"
+            mErrorMsg = line & ": The first line must be '[CIA Briefing]'."
         Else
-            ' Roles are read before events because each event is checked against mCrimeRoles. Each
-            ' role sees only the roles above it.
+            mCiaBriefing = file.ReadLine()
             line = file.ReadLine()
-            Do
-                Dim role As PlotRole = New PlotRole(line, mCrimeRoles)
-                If role.mErrorMsg.Length > 0 Then
-                    mErrorMsg = role.mErrorMsg
-                    GoTo done
-                End If
-                ' Role and event names are Collection keys, so a repeated name makes Add raise an
-                ' error.
-                mCrimeRoles.Add(role, role.mRole)
-                line = file.ReadLine()
-            Loop While Not (line Is Nothing OrElse line.Length = 0 OrElse _
-              line.Chars(0) = "[")
             If line Is Nothing OrElse line.Length = 0 OrElse line.Chars(0) <> "[" Then
                 mErrorMsg = line & _
-                  ": The first line after the roles must be '[Event,...]"
+                  ": The first line after the CIA briefing must be '[Roles,...]"
             Else
+                ' Roles are read before events because each event is checked against mCrimeRoles. Each
+                ' role sees only the roles above it.
                 line = file.ReadLine()
                 Do
-                    Dim line2 As String = file.ReadLine()
-                    Dim curEvent As PlotEvent = New PlotEvent(line, line2, mCrimeRoles, mEvents)
-                    If curEvent.mErrorMsg.Length > 0 Then
-                        mErrorMsg = curEvent.mErrorMsg
+                    Dim role As PlotRole = New PlotRole(line, mCrimeRoles)
+                    If role.mErrorMsg.Length > 0 Then
+                        mErrorMsg = role.mErrorMsg
                         GoTo done
                     End If
-                    mEvents.Add(curEvent, curEvent.mEvent)
-                    line = file.ReadLine()
-                    If Not line Is Nothing AndAlso line.Length > 0 Then
-                        mErrorMsg = line & _
-                          ": Events must be separated by an empty line."
-                        GoTo done
-                    End If
-                    ' After the blank separator, another blank line, the end of the file or a '['
-                    ' line ends the events.
+                    ' Role and event names are Collection keys, so a repeated name makes Add raise an
+                    ' error.
+                    mCrimeRoles.Add(role, role.mRole)
                     line = file.ReadLine()
                 Loop While Not (line Is Nothing OrElse line.Length = 0 OrElse _
                   line.Chars(0) = "[")
-                file.Close()
-                bOk = True
+                If line Is Nothing OrElse line.Length = 0 OrElse line.Chars(0) <> "[" Then
+                    mErrorMsg = line & _
+                      ": The first line after the roles must be '[Event,...]"
+                Else
+                    line = file.ReadLine()
+                    Do
+                        Dim line2 As String = file.ReadLine()
+                        Dim curEvent As PlotEvent = New PlotEvent(line, line2, mCrimeRoles, mEvents)
+                        If curEvent.mErrorMsg.Length > 0 Then
+                            mErrorMsg = curEvent.mErrorMsg
+                            GoTo done
+                        End If
+                        mEvents.Add(curEvent, curEvent.mEvent)
+                        line = file.ReadLine()
+                        If Not line Is Nothing AndAlso line.Length > 0 Then
+                            mErrorMsg = line & _
+                              ": Events must be separated by an empty line."
+                            GoTo done
+                        End If
+                        ' After the blank separator, another blank line, the end of the file or a '['
+                        ' line ends the events.
+                        line = file.ReadLine()
+                    Loop While Not (line Is Nothing OrElse line.Length = 0 OrElse _
+                      line.Chars(0) = "[")
+                    bOk = True
+                End If
             End If
         End If
-    End If
+    End Using
 done:
     Return bOk
 End Function

@@ -22,7 +22,7 @@ Public mErrorMsg As String = ""
 
 Public Sub New(ByVal line As String, ByVal line2 As String, _
     ByRef crimeRoles As Collection, ByRef events As Collection)
-    Dim Parts() As String = line.Split(",")
+    Dim Parts() As String = If(line, "").Split(",")
     Dim s As String
     Dim i As Integer
     If Parts.Length < 4 Then
@@ -63,7 +63,7 @@ Public Sub New(ByVal line As String, ByVal line2 As String, _
         Return
     End If
     mReceiver = Parts(3)
-    If Parts.Length > 4 Then
+    If Parts.Length > 4 AndAlso Parts(4).Length > 0 Then
         ' Dependencies are checked against the events already loaded, so an event can only depend
         ' on events above it. For example, "a+b" needs both a and b earlier.
         mDependencies = Parts(4).Split("+")

@@ -28,7 +28,7 @@ Public mRank As OrgRank = OrgRank.oraNone
 Public mErrorMsg As String = ""
 
 Public Sub New(ByVal line As String, ByRef crimeRoles As Collection)
-    Dim Parts() As String = line.Split(",")
+    Dim Parts() As String = If(line, "").Split(",")
     Dim s As String
 
     If Parts.Length <> 4 Then

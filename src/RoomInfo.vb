@@ -49,6 +49,7 @@ Partial Public Class RoomInfo
         Dim p As New Pen(mSkirtingColor)
         p.Width = 4
         g.DrawRectangle(p, mFloorRect)
+        p.Dispose()
         For Each d As Door In mDoors
             If d.mCrack Then
                 g.FillRectangle(mFloorBrush, d.GetSpaceTakenRect())
@@ -555,6 +556,7 @@ Partial Public Class RoomInfo
             p.Width = 2
             g.DrawRectangle(p, xOffset + 1, yOffset + 1, mSize.X * 4 + 8, mSize.Y * 4 + 8)
             g.DrawRectangle(p, xOffset + 2, yOffset + 2, mSize.X * 4 + 6, mSize.Y * 4 + 6)
+            p.Dispose()
             g.FillRectangle(mFloorBrush, xOffset + 3, yOffset + 3, mSize.X * 4 + 4, mSize.Y * 4 + 4)
             'doors
             For Each d As Door In mDoors

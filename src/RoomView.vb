@@ -460,6 +460,7 @@ Public Class RoomView
     Private Sub RoomView_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         mCursorPos = New Point(e.X, e.Y)
         Dim g As Graphics = Me.CreateGraphics
+        g.Dispose()
         ProcessMouseMove()
     End Sub
 

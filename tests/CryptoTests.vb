@@ -83,6 +83,17 @@ Public Class CryptoTests
         ca.Close()
     End Sub
 
+    ''' <summary>
+    ''' Reads a plot written from text, its lines separated by "|", and checks that the file is let go.
+    ''' </summary>
+    Private Shared Function ReadPlot(ByVal p As Plot, ByVal text As String) As Boolean
+        Dim fn As String = Path.GetTempFileName()
+        File.WriteAllText(fn, text.Replace("|", vbLf))
+        ReadPlot = p.OpenFile(fn)
+        File.Open(fn, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
+        File.Delete(fn)
+    End Function
+
     <Fact>
     Public Sub ShippedPlotReads()
         Dim p As New Plot
@@ -104,15 +115,21 @@ Public Class CryptoTests
     <InlineData("[CIA Briefing]|b|[Roles]|Boss,main,new,agent|[Events]|E,message,Boss,Boss,F|t|", "dependencies must contain")>
     <InlineData("[CIA Briefing]|b|[Roles]|Boss,main,new,agent|[Events]|E,message,Boss,Boss|t|F,message,Boss,Boss|t|", "separated by an empty line")>
     <InlineData("[CIA Briefing]|b||Boss,main,new,agent", "after the CIA briefing")>
+    <InlineData("[CIA Briefing]|b", "after the CIA briefing")>
     <InlineData("[CIA Briefing]|b|[Roles]|Boss,main,new,agent||[Events]", "after the roles")>
     <InlineData("[CIA Briefing]|b|[Roles]|Boss,main,new,agent", "after the roles")>
+    <InlineData("[CIA Briefing]|b|[Roles]", "roles must contain")>
+    <InlineData("[CIA Briefing]|b|[Roles]|Boss,main,new,agent|[Events]", "at least the event name")>
     <InlineData("Briefing|b", "first line must be")>
     Public Sub BrokenPlotGivesTheParsersMessage(ByVal text As String, ByVal message As String)
-        Dim fn As String = Path.GetTempFileName()
-        File.WriteAllText(fn, text.Replace("|", vbLf))
         Dim p As New Plot
-        Assert.False(p.OpenFile(fn))
+        Assert.False(ReadPlot(p, text))
         Assert.Contains(message, p.mErrorMsg)
-        File.Delete(fn)
+    End Sub
+
+    <Fact>
+    Public Sub EventWithObjectsAndNoDependenciesReads()
+        Dim p As New Plot
+        Assert.True(ReadPlot(p, "[CIA Briefing]|b|[Roles]|Boss,main,new,agent|[Events]|E,message,Boss,Boss,,case|t|"), p.mErrorMsg)
     End Sub
 End Class
