@@ -504,7 +504,7 @@ Public Class CityView
     End Sub
 
     Public Sub AdjustVisibility(ByVal c1 As Car, ByVal c2 As Car, ByVal seen As Boolean)
-        Dim washedVisibility As Integer = CType(c1.mCarInfo.Detection.Value, Integer)
+        Dim washedVisibility As Integer = c1.mCarInfo.Detection.Value
         ' washOutVisibility is the amount lost per tick. Example: a maximum of 1000 gives 4.
         Dim washOutVisibility As Integer = CInt(c1.mCarInfo.Detection.Maximum / 250)
 
@@ -668,7 +668,7 @@ Public Class CityView
 
         ' maxOffset limits the scroll step on the longer axis while keeping the ratio between the
         ' axes. Example: offsets (3240, 810) become (1620, 405).
-        Dim maxOffset As Object = mSize
+        Dim maxOffset As Integer = mSize
 
         Dim x As Integer = Me.HorizontalScroll.Value
         Dim y As Integer = Me.VerticalScroll.Value

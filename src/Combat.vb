@@ -235,7 +235,7 @@ Public Class Combat
     ''' <summary>
     ''' Integer multiplication, so a magnitude above 46340 overflows.
     ''' </summary>
-    Public Shared Function Square(ByVal i As Integer) As Object
+    Public Shared Function Square(ByVal i As Integer) As Integer
         Return i * i
     End Function
 
@@ -243,7 +243,7 @@ Public Class Combat
     ''' Squared distance with no square root, so compare it against squared ranges. For example,
     ''' (0,0) and (3,4) give 25.
     ''' </summary>
-    Public Shared Function Distance2(ByVal p1 As Drawing.Point, ByVal p2 As Drawing.Point) As Object
+    Public Shared Function Distance2(ByVal p1 As Drawing.Point, ByVal p2 As Drawing.Point) As Integer
         Return Square(p1.X - p2.X) + Square(p1.Y - p2.Y)
     End Function
 

@@ -136,28 +136,28 @@ Public Function CanMoveTo(ByVal x As Double, ByVal y As Double, _
     Dim bOk As Boolean = False
     d = GetCloserDoor()
     If x - gGuardSize < mRoomInfo.mFloorRect.Left Then
-        If Not d Is Nothing AndAlso CBool(d.mCrack And _
+        If Not d Is Nothing AndAlso (d.mCrack And _
           d.mFacing = Car.Direction.dirEast) Then
             bOk = True
         Else
             d = Nothing
         End If
     ElseIf x + gGuardSize > mRoomInfo.mFloorRect.Right Then
-        If Not d Is Nothing AndAlso CBool(d.mCrack And _
+        If Not d Is Nothing AndAlso (d.mCrack And _
           d.mFacing = Car.Direction.dirWest) Then
             bOk = True
         Else
             d = Nothing
         End If
     ElseIf y - gGuardSize < mRoomInfo.mFloorRect.Top Then
-        If Not d Is Nothing AndAlso CBool(d.mCrack And _
+        If Not d Is Nothing AndAlso (d.mCrack And _
           d.mFacing = Car.Direction.dirSouth) Then
             bOk = True
         Else
             d = Nothing
         End If
     ElseIf y + gGuardSize > mRoomInfo.mFloorRect.Bottom Then
-        If Not d Is Nothing AndAlso CBool(d.mCrack And _
+        If Not d Is Nothing AndAlso (d.mCrack And _
           d.mFacing = Car.Direction.dirNorth) Then
             bOk = True
         Else
