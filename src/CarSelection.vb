@@ -31,7 +31,6 @@ Public Class CarSelection
         mCovertAction = ca
         mDriving = dr
 
-        Dim r As Random = New Random
         Me.tlCarInfo.Init(ca, False, "")
         Me.trCarInfo.Init(ca, False, "")
         Me.blCarInfo.Init(ca, False, "")

@@ -147,11 +147,8 @@ Public Class CityView
             Next
         Next
 
-        Dim pnt As Point
-
         For Each p As Point In dstPoints
-            pnt = p
-            mDestDist(pnt.X, pnt.Y) = 0
+            mDestDist(p.X, p.Y) = 0
         Next
 
         AdjustDestDistMatrix(dstPoints, 1)
@@ -165,10 +162,8 @@ Public Class CityView
     ''' </summary>
     Public Sub AdjustDestDistMatrix(ByVal points As Collection, ByVal d As Integer)
         Dim ns As New Collection
-        Dim p1 As Point
 
-        For Each p As Point In points
-            p1 = p
+        For Each p1 As Point In points
             ' mStreetS of (x, y) is the segment between rows y - 1 and y. Going north uses the
             ' cell's own flag and going south uses the flag of the cell below. CanCarGo follows
             ' the same rule, so both must change together.

@@ -214,7 +214,6 @@ Public Class HouseView
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim pt As Point, g As Graphics, ix As Integer, iy As Integer
-        Dim d As TimeSpan, t As Date = Now
         g = e.Graphics
         If mCovertAction Is Nothing Then
             g.Clear(Color.Black)
@@ -259,8 +258,6 @@ Public Class HouseView
         Next
         ' The agent is drawn last so it stays above guard dots.
         g.FillRectangle(Brushes.Red, pt.X, pt.Y, 2, 2)
-        d = Now - t
-        t = Now
     End Sub
 
     Public Sub TimerTick()

@@ -181,9 +181,7 @@ Public Function LookingInDirection(ByVal target As Person) As Boolean
 End Function
 
 Public Function GetFacing(ByVal target As Person) As Facing
-    Dim dx As Double = target.mPos.X - mPos.X
-    Dim dy As Double = target.mPos.Y - mPos.Y
-    Return GetFacing(CInt(dx), CInt(dy))
+    Return GetFacing(target.mPos.X - mPos.X, target.mPos.Y - mPos.Y)
 End Function
 
 Public Function GetFacing(ByVal dx As Integer, ByVal dy As Integer) _

@@ -583,9 +583,6 @@ Partial Public Class RoomInfo
 
     Public Sub SetPath(ByVal guard As Person, ByVal dest As Point)
 
-        ' start and elapse are only timing values and do not affect the path.
-        Dim start As Date = Now
-
         SetDestination(dest)
 
         Dim path As New Collection
@@ -593,17 +590,11 @@ Partial Public Class RoomInfo
         FillPath(path, guard.mPos)
         guard.SetPath(path)
 
-        Dim elapse As TimeSpan = Now - start
-        start = Now 'for debug purposes
-
     End Sub
 
     Public Sub SetRandomDestination(ByVal guard As Person)
 
-        Dim start As Date = Now
         SetPath(guard, GetRandomPos())
-        Dim elapse As TimeSpan = Now - start
-        start = Now
 
     End Sub
 

@@ -84,18 +84,13 @@ Public Class RoomView
         g.DrawImage(bm, guard.mPos.X - (bm.Width \ 2), guard.mPos.Y - (bm.Height \ 2))
     End Sub
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
-        Dim ds As DateTime
-        Dim ts As TimeSpan
         Dim g As Graphics = e.Graphics
         If mCovertAction Is Nothing Then
             Dim ri As New RoomInfo
             ri.Paint(e.ClipRectangle, g)
         Else
-            ds = Now
             Dim ri As RoomInfo = mHouse.GetCurrentRoom
             ri.Paint(e.ClipRectangle, g)
-            ts = Now - ds
-            ds = Now
             ' Downed guards are drawn in a first pass so that standing guards, and the agent drawn
             ' last, always appear on top of them.
             For Each guard As Person In mHouse.mGuards
@@ -109,8 +104,6 @@ Public Class RoomView
                 End If
             Next guard
             DrawPerson(mHouse.mAgent, g)
-            ts = Now - ds
-            ds = Now
         End If
     End Sub
     Public Sub ResetGuardDest()
@@ -318,9 +311,6 @@ Public Class RoomView
     ''' Called once per game tick. It returns whether the agent moved.
     ''' </summary>
     Public Function TimerTick() As Boolean
-        Dim ds As DateTime
-        Dim ts As TimeSpan
-        ds = Now
         MoveGuards()
         Dim agent As Person = mHouse.mAgent
         Dim room As RoomInfo = agent.mRoomInfo
@@ -378,8 +368,6 @@ Public Class RoomView
         End If
         AdjustAlarm()
         Invalidate()
-        ts = Now - ds
-        ds = Now
         Return moved
     End Function
     Private Sub RoomView_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseClick
@@ -437,7 +425,6 @@ Public Class RoomView
     Public Sub ProcessMouseMove()
         If mMouseDownMeaning = MouseDownMeaning.Aim Then Exit Sub
         Dim agent As Person = mHouse.mAgent
-        Dim room As RoomInfo = agent.mRoomInfo
         For Each g As Person In mHouse.mGuards
             If g.mSeen And g.mMode <> Person.Mode.Down Then
                 If MouseOnPerson(mCursorPos, g) Then
@@ -459,8 +446,6 @@ Public Class RoomView
 
     Private Sub RoomView_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         mCursorPos = New Point(e.X, e.Y)
-        Dim g As Graphics = Me.CreateGraphics
-        g.Dispose()
         ProcessMouseMove()
     End Sub
 
