@@ -23,7 +23,7 @@ Partial Class CarSelection
         Me.brCar2 = New System.Windows.Forms.Button
         Me.blCar2 = New System.Windows.Forms.Button
         Me.trCar2 = New System.Windows.Forms.Button
-        Me.tfCar2 = New System.Windows.Forms.Button
+        Me.tlCar2 = New System.Windows.Forms.Button
         Me.brCar1 = New System.Windows.Forms.Button
         Me.blCar1 = New System.Windows.Forms.Button
         Me.trCar1 = New System.Windows.Forms.Button
@@ -71,14 +71,14 @@ Partial Class CarSelection
         Me.trCar2.Text = "Car 2"
         Me.trCar2.UseVisualStyleBackColor = True
         '
-        'tfCar2
+        'tlCar2
         '
-        Me.tfCar2.Location = New System.Drawing.Point(127, 160)
-        Me.tfCar2.Name = "tfCar2"
-        Me.tfCar2.Size = New System.Drawing.Size(75, 23)
-        Me.tfCar2.TabIndex = 7
-        Me.tfCar2.Text = "Car 2"
-        Me.tfCar2.UseVisualStyleBackColor = True
+        Me.tlCar2.Location = New System.Drawing.Point(127, 160)
+        Me.tlCar2.Name = "tlCar2"
+        Me.tlCar2.Size = New System.Drawing.Size(75, 23)
+        Me.tlCar2.TabIndex = 7
+        Me.tlCar2.Text = "Car 2"
+        Me.tlCar2.UseVisualStyleBackColor = True
         '
         'brCar1
         '
@@ -160,7 +160,7 @@ Partial Class CarSelection
         Me.Controls.Add(Me.brCar2)
         Me.Controls.Add(Me.blCar2)
         Me.Controls.Add(Me.trCar2)
-        Me.Controls.Add(Me.tfCar2)
+        Me.Controls.Add(Me.tlCar2)
         Me.Controls.Add(Me.brCar1)
         Me.Controls.Add(Me.blCar1)
         Me.Controls.Add(Me.trCar1)
@@ -184,7 +184,7 @@ Partial Class CarSelection
     Friend WithEvents brCar2 As System.Windows.Forms.Button
     Friend WithEvents blCar2 As System.Windows.Forms.Button
     Friend WithEvents trCar2 As System.Windows.Forms.Button
-    Friend WithEvents tfCar2 As System.Windows.Forms.Button
+    Friend WithEvents tlCar2 As System.Windows.Forms.Button
     Friend WithEvents brCar1 As System.Windows.Forms.Button
     Friend WithEvents blCar1 As System.Windows.Forms.Button
     Friend WithEvents trCar1 As System.Windows.Forms.Button

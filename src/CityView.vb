@@ -904,7 +904,7 @@ Public Class CityView
         End If
     End Sub
 
-    Public Sub Break()
+    Public Sub Brake()
         Dim fc As Car = GetFocusCar()
 
         If (fc.mCarInfo.mSpeed > 0) Then

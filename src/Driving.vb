@@ -41,7 +41,7 @@ Public Class Driving
         ElseIf keyData = Keys.A Then
             City.Accelerate()
         ElseIf keyData = Keys.B Then
-            City.Break()
+            City.Brake()
         ElseIf keyData = Keys.R Then
             City.Arrest()
         ElseIf keyData = Keys.S Then
