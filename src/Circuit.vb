@@ -274,7 +274,7 @@ Public Class Circuit
 
         ' Clears exactly 5 of the 10 rows, leaving 5 alarms and 5 phones; a row already cleared is
         ' simply picked again.
-        Do While wiresCut < (10 - 5)
+        Do While wiresCut < 5
             Dim i As Integer = CovertAction.gRand.Next(10)
             If mWireOnAlarm(i) Then
                 mWireOnAlarm(i) = False

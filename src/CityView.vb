@@ -21,7 +21,7 @@ Public Class CityView
     End Enum
 
     Private mMode As Mode = Mode.mStart
-    Private mModeCountdown As Integer = 100 \ 5 + 1
+    Private mModeCountdown As Integer = 21
 
     Private mCtx As BufferedGraphicsContext
     Private mGraphic As BufferedGraphics
@@ -367,7 +367,7 @@ Public Class CityView
 
         ' The whole buffer is drawn in map coordinates and shifted by the scroll position. The
         ' inverse shift afterwards leaves the transform unchanged for the next frame.
-        buffer.TranslateTransform(CSng(0 - Me.HorizontalScroll.Value), CSng(0 - Me.VerticalScroll.Value))
+        buffer.TranslateTransform(CSng(-Me.HorizontalScroll.Value), CSng(-Me.VerticalScroll.Value))
 
         buffer.DrawImage(mCityBitmap, 0, 0)
         ' The suspect is drawn only while it stands where it was last seen. Otherwise its shadow
@@ -385,7 +385,7 @@ Public Class CityView
     End Sub
 
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
-        If mCovertAction Is Nothing = False Then
+        If mCovertAction IsNot Nothing Then
             DrawOnGraphics(e.Graphics)
         End If
     End Sub
@@ -534,7 +534,7 @@ Public Class CityView
             ' returns to mNormal once both cars are below half of their maximum.
             If (mMode = Mode.mNormal) Then
                 mMode = Mode.mEscape
-                mModeCountdown = 50 * 4 + 10
+                mModeCountdown = 210
             End If
         End If
 
@@ -837,8 +837,8 @@ Public Class CityView
         ' At speed 40 this adds 1 per tick, so a 64-unit block takes 64 ticks. The overshoot past
         ' 64 is carried into the next block rather than dropped.
         c.mDistance = c.mDistance + 2 * c.mCarInfo.mSpeed / 80
-        If (c.mDistance > (8 * 8)) Then
-            c.mDistance = c.mDistance - 8 * 8
+        If (c.mDistance > 64) Then
+            c.mDistance = c.mDistance - 64
             If (c.mDir = Car.Direction.dirSouth) Then
                 c.mStreetY = c.mStreetY + 1
             ElseIf (c.mDir = Car.Direction.dirNorth) Then
@@ -880,7 +880,7 @@ Public Class CityView
             c.mFl = Car.FlashingLight.flNone
             ' The distance is mirrored because the street coordinate moves to the intersection
             ' ahead. Example: 20 units past the last crossing becomes 44 from the next one.
-            c.mDistance = 8 * 8 - c.mDistance
+            c.mDistance = 64 - c.mDistance
             If (c.mDir = Car.Direction.dirSouth) Then
                 c.mStreetY = c.mStreetY + 1
             ElseIf (c.mDir = Car.Direction.dirNorth) Then
@@ -915,10 +915,10 @@ Public Class CityView
     Public Sub Arrest()
         Dim p1 As Point = mSuspectCar.GetArrestPoint()
         Dim p2 As Point = GetFocusCar.GetArrestPoint()
-        ' Only the focused car can make the arrest. It must be within Square(5 - 1) of the
+        ' Only the focused car can make the arrest. It must be within 4 pixels of the
         ' suspect's arrest point.
         Dim distance As Integer = Combat.Distance2(p1, p2)
-        If (distance < Combat.Square(5 - 1)) Then
+        If (distance < Combat.Square(4)) Then
             CarTimer.Enabled = False
             mDriving.SetMessage("You drive the suspect off the road and make the arrest!")
         End If

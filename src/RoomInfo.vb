@@ -274,9 +274,9 @@ Partial Public Class RoomInfo
         ' edge. dist is a squared distance, so it is compared with 80 squared.
         If f.mHigh Or (p1.mAction = Person.Action.acCrouching And p2.mAction = Person.Action.acCrouching) Then
             Return True
-        ElseIf p1.mAction = Person.Action.acCrouching And dist > Combat.Square(80) And pct <= 0.3333333333333333 Then
+        ElseIf p1.mAction = Person.Action.acCrouching And dist > Combat.Square(80) And pct <= 1 / 3 Then
             Return True
-        ElseIf p2.mAction = Person.Action.acCrouching And dist > Combat.Square(80) And pct >= 0.6666666666666666 Then
+        ElseIf p2.mAction = Person.Action.acCrouching And dist > Combat.Square(80) And pct >= 2 / 3 Then
             Return True
         Else
             Return False
