@@ -65,7 +65,7 @@ Public Class CarSelection
         SetCar1(Me.tlCarInfo)
     End Sub
 
-    Private Sub tfCar2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlCar2.Click
+    Private Sub tlCar2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tlCar2.Click
         SetCar2(Me.tlCarInfo)
     End Sub
 
